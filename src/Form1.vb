@@ -318,6 +318,7 @@ Public Class Form1
                         If JK_Err_Kod_Pracownika Then
 
                             TSL_Status.Text = "Importuję dane pracownika" & vbNewLine & JK_Pracownik.ImieNazwiskoKod
+                            w("status") = ""
                             For Each r As DataColumn In dt.Columns
                                 If r.ColumnName.ToUpper <> "status".ToUpper And r.ColumnName.ToUpper <> "pracownik".ToUpper And r.ColumnName.ToUpper <> "akronim".ToUpper Then
                                     ' The column name without brackets is the day's date. In the
@@ -595,7 +596,8 @@ Public Class Form1
                             ' replaced again at the start of the next row.
                             JK_OPT_Sesja.Save()
                             JK_OPT_Sesja = JK_OPT_Login.CreateSession
-                            w("status") = "zaimportowano"
+                            ' A day that failed keeps its "niepowodzenie" status.
+                            If w("status") = "" Then w("status") = "zaimportowano"
                             JK_Redukuj_Pamiec()
                         Else
                             w("status") = "pominięto!" & vbNewLine & "brak pracownika"
