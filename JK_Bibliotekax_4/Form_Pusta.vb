@@ -50,6 +50,5 @@ Public Class Form_Pusta
     ''' <summary>Shows that the program is busy (True) or ready again (False).</summary>
     Public Sub JK_Powiedz(Zajety As Boolean)
         UseWaitCursor = Zajety
-        Application.DoEvents()
     End Sub
 End Class

@@ -119,6 +119,23 @@ Public Class Zadania
     End Sub
 
     <Fact>
+    Public Sub Import_finds_the_employee_by_each_identification_mode()
+        Using f = Otworz_Form1()
+            Try
+                For Each tryb In {("imie", f.RB_Imie), ("kody", f.RB_Akronim), ("lacznie", f.RB_Nazwisko_Imie_Akronim)}
+                    Rejestr_Zapisz(Serwer_SQL.P_Arkusz, tryb.Item1)
+                    tryb.Item2.Checked = True
+                    Wczytaj(f, Plan)
+                    Assert.Contains("PLAN P001 2026-03-01 TypyDni_DzienPracujacy - 07:00-15:00@1", Importuj(f))
+                    Assert.Equal("pominięto!" & vbNewLine & "brak pracownika", Kolumna(f, "status")(2))
+                Next
+            Finally
+                Rejestr_Zapisz(Serwer_SQL.P_Arkusz, "grafik")
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Company_switch_reloads_the_zone_list()
         Using f = Otworz_Form1()
             f.ComboBox_Strefa.DataSource = Nothing
