@@ -19,7 +19,6 @@ Public Class Serwer_SQL
 
     Public Sub New()
         Rejestr_Zapisz(P_Serwer, "localhost," & Port)
-        Rejestr_Zapisz(P_Arkusz, "grafik")
         Rejestr_Zapisz(P_Swieta, "")
         Rejestr_Zapisz(P_Wolne, "")
         Dim bin = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar)

@@ -9,6 +9,11 @@ Imports JK_Import_DorreLor_PP
 Public Class Zadania
     Private Shared ReadOnly Plan As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dane", "plan.xlsx")
 
+    ' Each test starts from the default sheet.
+    Public Sub New()
+        Rejestr_Zapisz(Serwer_SQL.P_Arkusz, "grafik")
+    End Sub
+
     Private Shared Sub Wczytaj(f As Form1, Plik As String)
         f.OpenFileDialog1.FileName = Plik
         GetType(Form1).GetMethod("Wczytaj_XLS_PP", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
@@ -43,16 +48,12 @@ Public Class Zadania
     <Fact>
     Public Sub Settings_saved_in_the_options_window_name_the_sheet_that_is_read()
         Using f = Otworz_Form1()
-            Try
-                Ustawienia = Ustaw(Serwer_SQL.P_Arkusz, "kody")
-                f._Form_Opcje.PerformClick()
-                Assert.Equal("kody", Rejestr_Odczytaj(Serwer_SQL.P_Arkusz))
-                f.RB_Akronim.Checked = True
-                Wczytaj(f, Plan)
-                Assert.Equal({"P001", "P002", "P999"}, Kolumna(f, "akronim"))
-            Finally
-                Rejestr_Zapisz(Serwer_SQL.P_Arkusz, "grafik")
-            End Try
+            Ustawienia = Ustaw(Serwer_SQL.P_Arkusz, "kody")
+            f._Form_Opcje.PerformClick()
+            Assert.Equal("kody", Rejestr_Odczytaj(Serwer_SQL.P_Arkusz))
+            f.RB_Akronim.Checked = True
+            Wczytaj(f, Plan)
+            Assert.Equal({"P001", "P002", "P999"}, Kolumna(f, "akronim"))
         End Using
     End Sub
 
@@ -70,20 +71,16 @@ Public Class Zadania
     <Fact>
     Public Sub Load_splits_the_combined_header_and_reports_what_it_cannot_read()
         Using f = Otworz_Form1()
-            Try
-                Rejestr_Zapisz(Serwer_SQL.P_Arkusz, "lacznie")
-                f.RB_Nazwisko_Imie_Akronim.Checked = True
-                Wczytaj(f, Plan)
-                Assert.Equal({"Kowalski Jan ", "Nowak Anna ", "Zielony Adam "}, Kolumna(f, "pracownik"))
-                Assert.Equal({" P001", " P002", " P999"}, Kolumna(f, "akronim"))
-                Wczytaj(f, "*.xls")
-                Assert.Equal("nie wybrałeś pliku do zaimportowania!", f.Label_Ostatnio.Text)
-                Rejestr_Zapisz(Serwer_SQL.P_Arkusz, "brak")
-                Wczytaj(f, Plan)
-                Assert.Equal("nie udało się zaimportować danych!", f.Label_Ostatnio.Text)
-            Finally
-                Rejestr_Zapisz(Serwer_SQL.P_Arkusz, "grafik")
-            End Try
+            Rejestr_Zapisz(Serwer_SQL.P_Arkusz, "lacznie")
+            f.RB_Nazwisko_Imie_Akronim.Checked = True
+            Wczytaj(f, Plan)
+            Assert.Equal({"Kowalski Jan ", "Nowak Anna ", "Zielony Adam "}, Kolumna(f, "pracownik"))
+            Assert.Equal({" P001", " P002", " P999"}, Kolumna(f, "akronim"))
+            Wczytaj(f, "*.xls")
+            Assert.Equal("nie wybrałeś pliku do zaimportowania!", f.Label_Ostatnio.Text)
+            Rejestr_Zapisz(Serwer_SQL.P_Arkusz, "brak")
+            Wczytaj(f, Plan)
+            Assert.Equal("nie udało się zaimportować danych!", f.Label_Ostatnio.Text)
         End Using
     End Sub
 
@@ -121,17 +118,13 @@ Public Class Zadania
     <Fact>
     Public Sub Import_finds_the_employee_by_each_identification_mode()
         Using f = Otworz_Form1()
-            Try
-                For Each tryb In {("imie", f.RB_Imie), ("kody", f.RB_Akronim), ("lacznie", f.RB_Nazwisko_Imie_Akronim)}
-                    Rejestr_Zapisz(Serwer_SQL.P_Arkusz, tryb.Item1)
-                    tryb.Item2.Checked = True
-                    Wczytaj(f, Plan)
-                    Assert.Contains("PLAN P001 2026-03-01 TypyDni_DzienPracujacy - 07:00-15:00@1", Importuj(f))
-                    Assert.Equal("pominięto!" & vbNewLine & "brak pracownika", Kolumna(f, "status")(2))
-                Next
-            Finally
-                Rejestr_Zapisz(Serwer_SQL.P_Arkusz, "grafik")
-            End Try
+            For Each tryb In {("imie", f.RB_Imie), ("kody", f.RB_Akronim), ("lacznie", f.RB_Nazwisko_Imie_Akronim)}
+                Rejestr_Zapisz(Serwer_SQL.P_Arkusz, tryb.Item1)
+                tryb.Item2.Checked = True
+                Wczytaj(f, Plan)
+                Assert.Contains("PLAN P001 2026-03-01 TypyDni_DzienPracujacy - 07:00-15:00@1", Importuj(f))
+                Assert.Equal("pominięto!" & vbNewLine & "brak pracownika", Kolumna(f, "status")(2))
+            Next
         End Using
     End Sub
 
