@@ -115,15 +115,17 @@ Public Class Form1
                     ' dropped, so they never become day columns.
                     Dim str_polecenia_Excel As String = "SELECT * FROM [" & Rejestr_Odczytaj("Nazwa arkusza z planem pracy", False).ToString.Trim & "$] where f1 <> ''"
 
-                    Dim Connection_Excel As New Data.OleDb.OleDbConnection(str_polaczenia_Excel)
-                    Connection_Excel.Open()
-                    Dim Command_Excel As New Data.OleDb.OleDbCommand(str_polecenia_Excel, Connection_Excel)
-                    Dim adapter_Excel As New Data.OleDb.OleDbDataAdapter(Command_Excel)
-                    adapter_Excel.Fill(dt_Excel)
-                    adapter_Excel.Dispose()
-                    Command_Excel.Dispose()
-                    Connection_Excel.Close()
-                    Connection_Excel.Dispose()
+                    ' Using closes the workbook also when the sheet is missing or Fill throws.
+                    Using Connection_Excel As New Data.OleDb.OleDbConnection(str_polaczenia_Excel)
+                        Connection_Excel.Open()
+                        Dim Command_Excel As New Data.OleDb.OleDbCommand(str_polecenia_Excel, Connection_Excel)
+                        Dim adapter_Excel As New Data.OleDb.OleDbDataAdapter(Command_Excel)
+                        adapter_Excel.Fill(dt_Excel)
+                        adapter_Excel.Dispose()
+                        Command_Excel.Dispose()
+                        Connection_Excel.Close()
+                        Connection_Excel.Dispose()
+                    End Using
 
                     'wyliczenie okresu
                     Dim okres = Module_JK_Funkcje.JK_Data_Parse((dt_Excel.Rows(0).Item(0).ToString.ToLower & " 01").Replace(" ", "-"), "").Value
@@ -161,31 +163,35 @@ Public Class Form1
                     Application.DoEvents()
                     ' The match mode picks where the header goes. With surname or first name, it
                     ' goes into pracownik. With code, it goes into akronim. With the combined
-                    ' mode, it is split into both.
+                    ' mode, it is split into both. Rows were added only for columns with a
+                    ' header, so wiersz counts those columns and is the row that Excel column i
+                    ' was turned into.
+                    Dim wiersz As Integer = 0
                     If RB_Nazwisko_Imie_Akronim.Checked Then
                         For i As Integer = 1 To dt_Excel.Columns.Count - 1
-                            ' dt.Rows(i - 1) was built from Excel column i. This only holds while
-                            ' employee headers fill consecutive columns from column 1.
                             If IsDBNull(dt_Excel.Rows(0).Item(i)) = False Then
                                 ' Splits at the last "-", so "Surname Name - X1" gives "Surname
                                 ' Name " and " X1". The spaces are trimmed at lookup. A header
                                 ' without "-" makes InStrRev return 0 and Mid get length -1, which
                                 ' throws and aborts the whole load.
-                                dt.Rows(i - 1).Item(0) = Mid(dt_Excel.Rows(0).Item(i), 1, InStrRev(dt_Excel.Rows(0).Item(i), "-") - 1)
-                                dt.Rows(i - 1).Item(1) = Mid(dt_Excel.Rows(0).Item(i), InStrRev(dt_Excel.Rows(0).Item(i), "-") + 1)
+                                dt.Rows(wiersz).Item(0) = Mid(dt_Excel.Rows(0).Item(i), 1, InStrRev(dt_Excel.Rows(0).Item(i), "-") - 1)
+                                dt.Rows(wiersz).Item(1) = Mid(dt_Excel.Rows(0).Item(i), InStrRev(dt_Excel.Rows(0).Item(i), "-") + 1)
+                                wiersz += 1
                             End If
                         Next
                     ElseIf RB_Nazwisko.Checked Or RB_Imie.Checked Then
                         For i As Integer = 1 To dt_Excel.Columns.Count - 1
                             If IsDBNull(dt_Excel.Rows(0).Item(i)) = False Then
-                                dt.Rows(i - 1).Item(0) = dt_Excel.Rows(0).Item(i)
+                                dt.Rows(wiersz).Item(0) = dt_Excel.Rows(0).Item(i)
+                                wiersz += 1
                             End If
                         Next
 
                     Else
                         For i As Integer = 1 To dt_Excel.Columns.Count - 1
                             If IsDBNull(dt_Excel.Rows(0).Item(i)) = False Then
-                                dt.Rows(i - 1).Item(1) = dt_Excel.Rows(0).Item(i)
+                                dt.Rows(wiersz).Item(1) = dt_Excel.Rows(0).Item(i)
+                                wiersz += 1
                             End If
                         Next
 
@@ -326,6 +332,18 @@ Public Class Form1
                                     ' passed over without a status.
                                     If _Czy_Wersja_Demo = False OrElse (_Czy_Wersja_Demo And CDate(r.ColumnName.Replace("[", "").Replace("]", "")).Day <= 10) Then
                                         Try
+                                            ' The cell is read before the plan day is replaced, so
+                                            ' a cell that cannot be written keeps the previous
+                                            ' plan. An empty cell leaves the day as it is. A value
+                                            ' that is no day-off code is read here as whole hours
+                                            ' "from-to" of a day, so "7:30-15" or "8-24" fails here.
+                                            If w(r.ColumnName) & "" = "" Then Continue For
+                                            Dim godzina_od As Date
+                                            Dim godzina_do As Date
+                                            If Not {"WH", "W5", "ND", "ŚW", "WW", "WN", "WŚ"}.Contains(w(r.ColumnName)) And Not Dodatkowe_dni_Swiateczne.Contains(w(r.ColumnName)) And Not Dodatkowe_dni_Wolne.Contains(w(r.ColumnName)) Then
+                                                godzina_od = "1899-12-30 " & Format(CInt(w(r.ColumnName).ToString.Split("-")(0)), "00") & ":00:00"
+                                                godzina_do = "1899-12-30 " & Format(CInt(w(r.ColumnName).ToString.Split("-")(1)), "00") & ":00:00"
+                                            End If
 
                                             ' Each imported day replaces the plan day for that
                                             ' date. If Dzien finds a day, it is deleted and
@@ -506,7 +524,7 @@ Public Class Form1
                                                 JK_Godzina.IGodzina_set_OdGodziny("1899-12-30 00:00:00")
                                                 JK_Godzina.IGodzina_set_DoGodziny("1899-12-30 00:00:00")
                                             ElseIf Dodatkowe_dni_Swiateczne.Contains(w(r.ColumnName)) Then
-                                                JDzien.Typ = TypyDniEnum.TypyDni_DzienWolny
+                                                JDzien.Typ = TypyDniEnum.TypyDni_DzienWolnyUstawowo
 
                                                 Dim JOpisyDnia As OpisyDzienWolny = JK_OPT_Sesja.CreateObject("CDN.OpisyDzienWolny")
                                                 Dim JDzienWolny As OpisDzienWolny = JOpisyDnia.Item(" ODW_Symbol = '" & w(r.ColumnName) & "' ")
@@ -526,7 +544,7 @@ Public Class Form1
                                                 JK_Godzina.IGodzina_set_OdGodziny("1899-12-30 00:00:00")
                                                 JK_Godzina.IGodzina_set_DoGodziny("1899-12-30 00:00:00")
                                             ElseIf Dodatkowe_dni_Wolne.Contains(w(r.ColumnName)) Then
-                                                JDzien.Typ = TypyDniEnum.TypyDni_DzienWolnyUstawowo
+                                                JDzien.Typ = TypyDniEnum.TypyDni_DzienWolny
 
                                                 Dim JOpisyDnia As OpisyDzienWolny = JK_OPT_Sesja.CreateObject("CDN.OpisyDzienWolny")
                                                 Dim JDzienWolny As OpisDzienWolny = JOpisyDnia.Item(" ODW_Symbol = '" & w(r.ColumnName) & "' ")
@@ -560,16 +578,12 @@ Public Class Form1
                                                 Dim JK_Godzina As GodzinaPlanuClass = JDzien_Godziny.AddNew()
                                                 JK_Godzina.LP = 1
 
-                                                ' Any other value is read as whole hours "from-to",
-                                                ' so "7-15" gives 07:00 to 15:00. A value such as
-                                                ' "7:30-15" or plain text makes CInt throw. At that
-                                                ' point the day has already been recreated and its
-                                                ' hours cleared in the session, which is still saved
-                                                ' below.
-                                                Dim godzina_od As String = Format(CInt(w(r.ColumnName).ToString.Split("-")(0)), "00")
-                                                Dim godzina_do As String = Format(CInt(w(r.ColumnName).ToString.Split("-")(1)), "00")
-                                                JK_Godzina.IGodzina_set_OdGodziny("1899-12-30 " & godzina_od & ":00:00")
-                                                JK_Godzina.IGodzina_set_DoGodziny("1899-12-30 " & godzina_do & ":00:00")
+                                                ' Any other value was read above as whole hours
+                                                ' "from-to", so "7-15" gives 07:00 to 15:00. A value
+                                                ' such as "7:30-15" or plain text threw there, before
+                                                ' the day was touched.
+                                                JK_Godzina.IGodzina_set_OdGodziny(godzina_od)
+                                                JK_Godzina.IGodzina_set_DoGodziny(godzina_do)
 
                                                 Dim JK_Str As Strefy = JK_OPT_Sesja.CreateObject("CDN.Strefy")
                                                 ' Every working-hour entry gets the single zone

@@ -99,10 +99,11 @@ Public Class Zadania
                 "PLAN P001 2026-03-05 TypyDni_DzienWolnyUstawowo ŚW 00:00-00:00",
                 "PLAN P001 2026-03-06 TypyDni_DzienWolny WW 00:00-00:00",
                 "PLAN P001 2026-03-07 TypyDni_DzienWolny WN 00:00-00:00",
-                "PLAN P001 2026-03-08 TypyDni_DzienWolny UR 00:00-00:00",
-                "PLAN P001 2026-03-09 TypyDni_DzienWolnyUstawowo DW 00:00-00:00",
+                "PLAN P001 2026-03-08 TypyDni_DzienWolnyUstawowo UR 00:00-00:00",
+                "PLAN P001 2026-03-09 TypyDni_DzienWolny DW 00:00-00:00",
                 "PLAN P001 2026-03-10 TypyDni_DzienPracujacy - 08:00-16:00@1"}, zapisane.Where(Function(l) l.StartsWith("PLAN P001")))
-            Assert.Equal("PLAN P002 2026-03-02 TypyDni_DzienPracujacy - 08:00-16:00@1", zapisane.Single(Function(l) l.StartsWith("PLAN P002 2026-03-02")))
+            ' Nowak Anna's "7:30-15", "8-24" and empty cells leave those days as they were.
+            Assert.Equal({"PLAN P002 2026-03-02 TypyDni_DzienPracujacy - 08:00-16:00@1"}, zapisane.Where(Function(l) l.StartsWith("PLAN P002")))
             Dim stan = Kolumna(f, "status")
             Assert.Equal("zaimportowano", stan(0))
             Assert.StartsWith("niepowodzenie! => ", stan(1))
