@@ -5,7 +5,8 @@ Imports JK_Import_DorreLor_PP
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''X
+''' <summary>
+''' The SQL Server stand-in, started once for the tests on its own port, with the settings pointed at it.
 ''' </summary>
 Public Class Serwer_SQL
     Implements IDisposable
