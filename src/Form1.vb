@@ -1,4 +1,3 @@
-Imports System.Runtime.CompilerServices
 Imports JK_Bibliotekax_4
 Imports JK_Bibliotekax_4.Module_JK_Tabele
 Imports JK_Bibliotekax_4.Module_JK_Funkcje
@@ -6,9 +5,6 @@ Imports JK_Bibliotekax_4.JK_Wielofirmowosc_Module
 Imports JK_Bibliotekax_4.JK_Rejestry
 Imports JK_Bibliotekax_4.JK_Module_Optima
 Imports JK_Bibliotekax_4.Module_Komunikat
-Imports JK_Bibliotekax_4.JK_Module_TEXT
-Imports JK_Bibliotekax_4.JK_Funkcje_Graficzne
-Imports JK_Bibliotekax_4.JK_Module1
 Imports JK_Bibliotekax_4.Module_JK_Licencja
 Imports JK_Bibliotekax_4.JK_Reduktor_Pamieci
 Imports CDNBase
