@@ -73,7 +73,7 @@ Public Module JK_Module_Optima
             Try
                 Connection_Baza = New SqlConnection(Connection_String(_Baza))
                 Connection_Baza.Open()
-                Tabeal_STAT()
+                Tabela_STAT()
                 Forma.Tag = True
                 Return
             Catch ex As Exception

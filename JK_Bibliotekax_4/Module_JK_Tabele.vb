@@ -21,7 +21,7 @@ Public Module Module_JK_Tabele
     End Function
 
     ''' <summary>Readies the shared command for Connection_Baza, as after a change of company.</summary>
-    Public Sub Tabeal_STAT()
+    Public Sub Tabela_STAT()
         If Tabela_WykonajPolecenie_Baza_Command Is Nothing Then Tabela_WykonajPolecenie_Baza_Command = New SqlCommand With {.CommandTimeout = 15}
         Tabela_WykonajPolecenie_Baza_Command.Connection = Connection_Baza
     End Sub

@@ -668,7 +668,7 @@ Public Class Form1
             ' Every command run through this shared object times out after 15 seconds.
             Tabela_WykonajPolecenie_Baza_Command.CommandTimeout = 15
             Tabela_WykonajPolecenie_Baza_Command.CommandType = CommandType.Text
-            Tabeal_STAT()
+            Tabela_STAT()
         End If
 
         ' The zone list is reloaded so its IDs belong to the selected company's database.
