@@ -260,10 +260,10 @@ Public Class Form1
 
         'sprawdzenie kolumny status
         If Not (TypeOf dt.Columns("status") Is DataColumn) Then
-            Dim dt_col_oper As New DataColumn("status")
-            dt.Columns.Add(dt_col_oper)
+            Dim dt_col_status As New DataColumn("status")
+            dt.Columns.Add(dt_col_status)
             DataGridView1.DataSource = dt
-            DataGridView1.Columns(dt_col_oper.ColumnName).DisplayIndex = 0
+            DataGridView1.Columns(dt_col_status.ColumnName).DisplayIndex = 0
         End If
 
 
@@ -283,41 +283,40 @@ Public Class Form1
                         Dim JK_pracownicy As CDNPrac.Pracownicy = JK_OPT_Sesja.CreateObject("CDN.Pracownicy")
 
                         Dim JK_Pracownik As CDNPrac.Pracownik
-                        Dim JK_Err_Kod_Pracownika As Boolean
-                        JK_Err_Kod_Pracownika = False
+                        Dim JK_Znaleziono_Pracownika As Boolean
+                        JK_Znaleziono_Pracownika = False
                         If RB_Nazwisko.Checked Then
                             'sprawdzenie kodu pracownika po nazwisku
                             Dim JK_Pracownicy_SQL As DataTable = Tabela_Select("PRI_Kod as Pracownik", "CDN.Pracidx", "rtrim(PRI_Nazwisko) + N' ' + rtrim(PRI_Imie1) = '" & w.Item("pracownik").ToString.Trim.Replace("'", "''") & "'", "", False, 0)
                             If JK_Pracownicy_SQL.Rows.Count > 0 Then
                                 JK_Pracownik = JK_pracownicy.Item("PRA_Kod = '" & JK_Pracownicy_SQL.Rows(0).Item("Pracownik") & "'")
-                                JK_Err_Kod_Pracownika = True
+                                JK_Znaleziono_Pracownika = True
                             End If
                         ElseIf RB_Imie.Checked Then
                             'sprawdzenie kodu pracownika po imieniu
                             Dim JK_Pracownicy_SQL As DataTable = Tabela_Select("PRI_Kod as Pracownik", "CDN.Pracidx", "rtrim(PRI_Imie1) + N' ' + rtrim(PRI_Nazwisko) = '" & w.Item("pracownik").ToString.Trim.Replace("'", "''") & "'", "", False, 0)
                             If JK_Pracownicy_SQL.Rows.Count > 0 Then
                                 JK_Pracownik = JK_pracownicy.Item("PRA_Kod = '" & JK_Pracownicy_SQL.Rows(0).Item("Pracownik") & "'")
-                                JK_Err_Kod_Pracownika = True
+                                JK_Znaleziono_Pracownika = True
                             End If
                         ElseIf RB_Akronim.Checked Then
                             'sprawdzenie kodu pracownika po manualnym wprowadzeniu
                             Dim JK_Pracownicy_SQL As DataTable = Tabela_Select("PRI_Kod as Pracownik", "CDN.Pracidx", "PRi_Kod = '" & w.Item("Akronim").ToString.Trim.Replace("'", "''") & "' ", "", False, 0)
                             If JK_Pracownicy_SQL.Rows.Count > 0 Then
                                 JK_Pracownik = JK_pracownicy.Item("PRA_Kod = '" & w.Item("Akronim").ToString.Trim.Replace("'", "''") & "'")
-                                JK_Err_Kod_Pracownika = True
+                                JK_Znaleziono_Pracownika = True
                             End If
                         Else
                             'sprawdzenie kodu pracownika po manualnym wprowadzeniu
                             Dim JK_Pracownicy_SQL As DataTable = Tabela_Select("PRI_Kod as Pracownik", "CDN.Pracidx", "PRi_Kod = '" & w.Item("Akronim").ToString.Trim.Replace("'", "''") & "' ", "", False, 0)
                             If JK_Pracownicy_SQL.Rows.Count > 0 Then
                                 JK_Pracownik = JK_pracownicy.Item("PRA_Kod = '" & w.Item("Akronim").ToString.Trim.Replace("'", "''") & "'")
-                                JK_Err_Kod_Pracownika = True
+                                JK_Znaleziono_Pracownika = True
                             End If
                         End If
 
-                        ' True here means an employee was found. Without a match nothing is
-                        ' written for this row.
-                        If JK_Err_Kod_Pracownika Then
+                        ' Without a match nothing is written for this row.
+                        If JK_Znaleziono_Pracownika Then
 
                             TSL_Status.Text = "Importuję dane pracownika" & vbNewLine & JK_Pracownik.ImieNazwiskoKod
                             w("status") = ""
@@ -345,21 +344,21 @@ Public Class Form1
                                             ' date. If Dzien finds a day, it is deleted and
                                             ' re-added. If the lookup throws, the catch below adds
                                             ' the day fresh.
-                                            Dim JPracownik As PlanPracy = JK_Pracownik.PlanPracy
+                                            Dim JPlanPracy As PlanPracy = JK_Pracownik.PlanPracy
 
                                             Dim JDzien As DzienPlanuClass
                                             Dim JDzien_Godziny As ClientCollectionClass
 
                                             Try
-                                                JDzien = JPracownik.Dzien(CDate(r.ColumnName.Replace("[", "").Replace("]", "")))
+                                                JDzien = JPlanPracy.Dzien(CDate(r.ColumnName.Replace("[", "").Replace("]", "")))
 
 
-                                                JPracownik.Delete(CDate(r.ColumnName.Replace("[", "").Replace("]", "")))
-                                                JDzien = JPracownik.AddNew(CDate(r.ColumnName.Replace("[", "").Replace("]", "")))
+                                                JPlanPracy.Delete(CDate(r.ColumnName.Replace("[", "").Replace("]", "")))
+                                                JDzien = JPlanPracy.AddNew(CDate(r.ColumnName.Replace("[", "").Replace("]", "")))
                                                 JDzien.IDzien_set_Zrodlo(0)
                                                 JDzien_Godziny = JDzien.IDzien_get_Godziny()
                                             Catch ex As Exception
-                                                JDzien = JPracownik.AddNew(CDate(r.ColumnName.Replace("[", "").Replace("]", "")))
+                                                JDzien = JPlanPracy.AddNew(CDate(r.ColumnName.Replace("[", "").Replace("]", "")))
                                                 JDzien.IDzien_set_Zrodlo(0)
                                                 JDzien_Godziny = JDzien.IDzien_get_Godziny()
                                             End Try
@@ -581,12 +580,12 @@ Public Class Form1
                                                 JK_Godzina.IGodzina_set_OdGodziny(godzina_od)
                                                 JK_Godzina.IGodzina_set_DoGodziny(godzina_do)
 
-                                                Dim JK_Str As Strefy = JK_OPT_Sesja.CreateObject("CDN.Strefy")
+                                                Dim JK_Strefy As Strefy = JK_OPT_Sesja.CreateObject("CDN.Strefy")
                                                 ' Every working-hour entry gets the single zone
                                                 ' picked in the combo. SelectedValue is DST_DstId,
                                                 ' bound in Me_Load.
-                                                Dim JK_Str_Str As Strefa = JK_Str.Item(" DST_DstId = " & ComboBox_Strefa.SelectedValue & " ")
-                                                JK_Godzina.IGodzina_set_Strefa(JK_Str_Str)
+                                                Dim JK_Strefa As Strefa = JK_Strefy.Item(" DST_DstId = " & ComboBox_Strefa.SelectedValue & " ")
+                                                JK_Godzina.IGodzina_set_Strefa(JK_Strefa)
 
                                             End If
                                         Catch ex As Exception
