@@ -109,7 +109,7 @@ Public Class Form1
                     ' The sheet name comes from the parameter registered in New, and the "$"
                     ' suffix addresses a worksheet. Rows whose first column is empty or null are
                     ' dropped, so they never become day columns.
-                    Dim str_polecenia_Excel As String = "SELECT * FROM [" & Rejestr_Odczytaj("Nazwa arkusza z planem pracy", False).ToString.Trim & "$] where f1 <> ''"
+                    Dim str_polecenia_Excel As String = "SELECT * FROM [" & Rejestr_Odczytaj("Nazwa arkusza z planem pracy", False).Trim & "$] where f1 <> ''"
 
                     ' Using closes the workbook also when the sheet is missing or Fill throws.
                     Using Connection_Excel As New Data.OleDb.OleDbConnection(str_polaczenia_Excel)
@@ -247,13 +247,13 @@ Public Class Form1
         TSL_Status.Visible = True
 
         Dim Dodatkowe_dni_Wolne As New List(Of String)
-        Dim lista_wolne As String = Rejestr_Odczytaj("Dodatkowe dni wolne rozdzielone średnikiem", False).ToString.Trim
+        Dim lista_wolne As String = Rejestr_Odczytaj("Dodatkowe dni wolne rozdzielone średnikiem", False).Trim
         If lista_wolne.Trim <> "" Then
             Dodatkowe_dni_Wolne.AddRange(lista_wolne.Trim.Split(";"))
         End If
 
         Dim Dodatkowe_dni_Swiateczne As New List(Of String)
-        Dim lista_sw As String = Rejestr_Odczytaj("Dodatkowe dni świąteczne rozdzielone średnikiem", False).ToString.Trim
+        Dim lista_sw As String = Rejestr_Odczytaj("Dodatkowe dni świąteczne rozdzielone średnikiem", False).Trim
         If lista_sw.Trim <> "" Then
             Dodatkowe_dni_Swiateczne.AddRange(lista_sw.Trim.Split(";"))
         End If
